@@ -69,7 +69,7 @@ Public Class Form_Weihnachten
             Shape.VY += Gravitation
             Shape.X += Shape.VX
             Shape.Y += Shape.VY
-            If Shape.HitsBottom(Me.Height) Then
+            If Shape.HitsBottom(Me.ClientRectangle.Height) Then
                 If Shape.Hits < Shape.MaxHits Then
                     Shape.Hits += 1
                     ' Rests the text on the line HitsBottom tests, so it cannot sink through while
