@@ -9,11 +9,15 @@ Public Class FormTests
         Return GetType(Form_Weihnachten).GetField(Name, Hidden).GetValue(Target)
     End Function
 
+    Private Shared Sub SetBreakPoint(Form As Form_Weihnachten, BreakPoint As Integer)
+        GetType(Form_Weihnachten).GetField("RandomBreakPoint", Hidden).SetValue(Form, BreakPoint)
+    End Sub
+
     ''' <summary>A form whose timer is stopped and whose steps add a shape at the given chance of 300.</summary>
     Private Shared Function NewForm(BreakPoint As Integer) As Form_Weihnachten
         Dim Form As New Form_Weihnachten()
         CType(GetPrivate(Form, "_Timer_Steps"), Timer).Enabled = False
-        GetType(Form_Weihnachten).GetField("RandomBreakPoint", Hidden).SetValue(Form, BreakPoint)
+        SetBreakPoint(Form, BreakPoint)
         Return Form
     End Function
 
@@ -45,7 +49,7 @@ Public Class FormTests
             Assert.Equal("Frohe Weihnachten", Added.Text)
             Assert.InRange(Added.Y - Added.VY, 0, Height / 3)
 
-            GetType(Form_Weihnachten).GetField("RandomBreakPoint", Hidden).SetValue(Form, 0)
+            SetBreakPoint(Form, 0)
             Shapes.Clear()
             Dim Falling As Shape = Greeting(50, -10, 0)
             Shapes.Add(Greeting(Height * 1.3, 0, 0))
@@ -88,20 +92,21 @@ Public Class FormTests
         Assert.Equal(Hits, Greeting(500, 0, 0).HitsBottom(Bottom))
     End Sub
 
-    ' A greeting 30 above the client bottom, falling at 4, reaches it in one step (VY 10, Y bottom - 20).
+    ' A greeting 30 above the client bottom, falling at 4, reaches it in one step (VY 10, Y bottom - 20);
+    ' with MaxHits 1 it bounces from Hits 0 and falls on from Hits 1.
     <Theory>
-    <InlineData(0, 1, -28, -8, 1)>
-    <InlineData(1, 1, -20, 10, 1)>
-    Public Sub GreetingBouncesOnClientBottomUntilMaxHits(Hits As Integer, MaxHits As Integer, Y As Double, VY As Double, HitsAfter As Integer)
+    <InlineData(0, -28, -8)>
+    <InlineData(1, -20, 10)>
+    Public Sub GreetingBouncesOnClientBottomUntilMaxHits(Hits As Integer, Y As Double, VY As Double)
         Using Form As Form_Weihnachten = NewForm(0)
             Dim Bottom As Integer = Form.ClientRectangle.Height
-            Dim Falling As Shape = Greeting(Bottom - 30, 4, MaxHits)
+            Dim Falling As Shape = Greeting(Bottom - 30, 4, 1)
             Falling.Hits = Hits
             CType(GetPrivate(Form, "AllShapes"), List(Of Shape)).Add(Falling)
             DoStep(Form)
             Assert.Equal(Bottom + Y, Falling.Y)
             Assert.Equal(VY, Falling.VY)
-            Assert.Equal(HitsAfter, Falling.Hits)
+            Assert.Equal(1, Falling.Hits)
         End Using
     End Sub
 End Class
