@@ -57,6 +57,7 @@ Public Class Form_Weihnachten
         Do While i <= LastIndex
             ' A shape is removed only once it is 30% below the client area, past the bounce line.
             If AllShapes.Item(i).HitsBottom(Me.ClientRectangle.Height * 1.3) Then
+                AllShapes.Item(i).Dispose()
                 AllShapes.RemoveAt(i)
                 LastIndex -= 1
             End If

@@ -3,6 +3,7 @@ Public Class Objects
     ''' A shape that moves on a plane with drawable text
     ''' </summary>
     Public Class Shape
+        Implements IDisposable
         Public Property X As Double ' The position of shape on X-axis
         Public Property Y As Double ' The position of shape on Y-axis
         Public Property VX As Double ' The movement speed on X-axis
@@ -64,7 +65,16 @@ Public Class Objects
         ''' Draws the shape to a given graphics
         ''' </summary>
         Public Sub DrawToGraphics(ByVal g As Graphics)
-            g.DrawString(Text, TextFont, New SolidBrush(TextColor), CSng(X), CSng(Y))
+            Using TextBrush As New SolidBrush(TextColor)
+                g.DrawString(Text, TextFont, TextBrush, CSng(X), CSng(Y))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Releases the font when the form removes the shape
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            TextFont.Dispose()
         End Sub
     End Class
 End Class
